@@ -1,0 +1,144 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Hosts each layout item's player process as a child window of this form and stops them all when
+''' the form closes.
+''' </summary>
+Public Class frmLayout
+    Private cPlay As Play.clsPlay
+    Private lay As Layout.ClsLayout
+    Private fx As FFMPeg.clsFFMPeg
+    Private cParse As Parser.ClsParser
+    Private nWin As Integer
+    Private nPlay As Integer
+    Private LayOutProcess() As Integer
+    Private nLayoutScript As Integer
+    Private bStop As Boolean
+
+    Public Declare Function SetParent Lib "user32" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
+
+    Public Sub New(ByVal cplayin As Play.clsPlay, ByVal layin As Layout.ClsLayout, ByVal fxin As FFMPeg.clsFFMPeg, ByVal cParsein As Parser.ClsParser, ByVal sLayout As String)
+        MyBase.New
+        InitializeComponent()
+        cPlay = cplayin
+        fx = fxin
+        cParse = cParsein
+        lay = layin
+        nWin = 0
+        ' nPlay is a layout index; GetLayoutItemSize takes the item number 1-based, so item 0 is
+        ' asked for as 1.
+        nPlay = lay.GetLayoutIndexByName(sLayout)
+    End Sub
+
+    Private Sub DoInit()
+        Dim nItem As Integer
+        Dim Item() As String = lay.GetLayoutItems
+        ' One slot per layout item, each holding the process number DoShowLayout returned for it,
+        ' so DoCloseScripts can stop them all.
+        ReDim LayOutProcess(UBound(Item))
+        Visible = True
+        bStop = False
+        ProcessOutputCommand(lay.LayOutItemscript)
+        Dim sLoc As String
+        For nItem = 0 To UBound(Item)
+            ' FormClosing sets bStop, so once closing starts no further items are launched.
+            If bStop Then Exit For
+            sLoc = lay.GetLayoutItemSize(nPlay, nItem + 1)
+            LayOutProcess(nItem) = DoShowLayout(Item(nItem), sLoc)
+        Next nItem
+        ' Each call resets and overwrites nLayoutScript, so DoCloseScripts stops only the process
+        ' from the latest call.
+        ProcessOutputCommand(lay.LayOutItemscript)
+    End Sub
+    Private Sub ProcessOutputCommand(ByVal sOutput As String)
+        Dim nOutputstream As Integer
+        Dim scmd As String
+        nLayoutScript = 0
+        If sOutput <> "" Then
+            ' Text after the first ";" names the stream, e.g. "x;Main" uses stream "Main". Without
+            ' ";" no output process starts.
+            nOutputstream = InStr(sOutput, Chr(59))
+            If nOutputstream > 0 Then
+                fx.ActiveStream = fx.GetStreamIndexbyName(Mid(sOutput, nOutputstream + 1, Len(sOutput) - nOutputstream))
+                scmd = fx.StreamCommand
+                ' The caption stands in for $WINDOW$, so the stream command can refer to this
+                ' window by its title.
+                scmd = scmd.Replace("$WINDOW$", Text)
+                nLayoutScript = cPlay.CreateOutputStreamData(False, scmd)
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' "name&lt;TAB&gt;command" runs the command as given; otherwise the text after the first space
+    ''' is a stream name. Returns 0 when nothing is started.
+    ''' </summary>
+    Private Function DoShowLayout(ByVal sItem As String, ByVal sLoc As String) As Integer
+        Dim i As Integer
+        Dim sOutput As String
+        Dim nTab As Integer
+        Dim nEPlay As Integer
+        Dim pLay As Process
+        Dim sItemName As String
+        pLay = Nothing
+        sOutput = ""
+        sItemName = sItem
+        nTab = InStr(sItemName, vbTab)
+        If nTab > 0 Then
+            sOutput = Mid(sItemName, nTab + 1, Len(sItemName) - nTab)
+            If sOutput <> "" Then
+                sItemName = ""
+            End If
+        Else
+            i = InStr(sItemName, Chr(32))
+            If i > 0 Then
+                sItemName = Mid(sItemName, i + 1, Len(sItemName) - i)
+            End If
+            If sItemName <> "" Then
+                fx.ActiveStream = fx.GetStreamIndexbyName(sItemName)
+                sOutput = fx.StreamCommand
+            End If
+        End If
+        sOutput = cParse.ReplaceProsigns(sOutput)
+        If sOutput <> "" Then
+            nEPlay = cPlay.SendIt(False, sOutput)
+            If nEPlay = 0 Then cParse.SetError("Unable to Start Process-" & sItemName)
+            If cParse.HaveError Then
+                cParse.OutputError("")
+            Else
+                cPlay.SetProcessData(nEPlay)
+                Dim hPlay = cPlay.SetProcessLoc(nEPlay, sLoc)
+                ' Re-parents only a real window handle, and not while the form is closing.
+                If bStop = False And hPlay > 0 Then
+                    SetParent(CType(hPlay, IntPtr), Me.Handle)
+                End If
+            End If
+            DoShowLayout = nEPlay
+        End If
+
+    End Function
+
+    Private Sub DoCloseScripts()
+        Dim i As Integer
+        If Not IsNothing(LayOutProcess) Then
+            For i = 0 To UBound(LayOutProcess)
+                cPlay.DoStopBatchScript(LayOutProcess(i))
+            Next
+        End If
+        ' Leaves a single zero entry rather than Nothing.
+        ReDim LayOutProcess(0)
+        If nLayoutScript > 0 Then
+            cPlay.DoStopBatchScript(nLayoutScript)
+        End If
+    End Sub
+
+    Private Sub frmLayout_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Set before stopping processes so a launch still in progress is not re-parented.
+        bStop = True
+        cCode.sParam = "Done"
+        DoCloseScripts()
+    End Sub
+
+    Private Sub frmLayout_Load(sender As Object, e As EventArgs) Handles Me.Load
+        DoInit()
+    End Sub
+End Class
