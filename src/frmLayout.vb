@@ -46,9 +46,6 @@ Public Class frmLayout
             sLoc = lay.GetLayoutItemSize(nPlay, nItem + 1)
             LayOutProcess(nItem) = DoShowLayout(Item(nItem), sLoc)
         Next nItem
-        ' Each call resets and overwrites nLayoutScript, so DoCloseScripts stops only the process
-        ' from the latest call.
-        ProcessOutputCommand(lay.LayOutItemscript)
     End Sub
     Private Sub ProcessOutputCommand(ByVal sOutput As String)
         Dim nOutputstream As Integer

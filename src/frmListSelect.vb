@@ -26,6 +26,8 @@ Public Class frmListSelect
         ' lists A and B, preselects B.
         If cCode.sParam <> "" Then
             sArray = Split(cCode.sParam, Chr(59))
+            ' Closing the window without Select or Cancel answers "" too.
+            cCode.sParam = ""
             If sArray(0) = "1" Then
                 lbData.SelectionMode = SelectionMode.MultiSimple
             Else

@@ -266,6 +266,7 @@ Public Class frmMain
         BBNFFMPegItem.Enabled = True
         bbnRunWindows.Visible = False
         bbnHelp.Visible = True
+        bbnHelp.Enabled = True
 
         Select Case n
 
@@ -598,7 +599,7 @@ Public Class frmMain
 
             ' Yes stops everything: DoStopLayout clears LayoutProcess, and the outer loop ends
             ' when it sees Nothing. No only sets bDone, which ends the wait for the current item;
-            ' the outer loop then goes on to the next item.
+            ' the outer loop then stops that item and goes on to the next.
             Select Case MsgBox("Select Yes to stop entire Playlist, No to stop script or Cancel to continue.", MsgBoxStyle.YesNoCancel, "User Stop")
                 Case MsgBoxResult.Yes
 
@@ -709,6 +710,7 @@ Public Class frmMain
                         Application.DoEvents()
 
                     Loop
+                    If Not IsNothing(LayoutProcess) Then cPlay.DoStopBatchScript(LayoutProcess(i))
 
                     If cParse.HaveError() Then
 
@@ -759,6 +761,7 @@ Public Class frmMain
     Private Sub DoEditScript()
         Dim s() As String
 
+        If lbStream.SelectedIndex < 0 Then Exit Sub
         s = Split(lbStream.SelectedItem, " ")
 
         fx.ActiveStream = fx.GetStreamIndexbyName(s(1))
@@ -772,6 +775,7 @@ Public Class frmMain
         Dim s As String
         Dim sa() As String
 
+        If lbStream.SelectedIndex < 0 Then Exit Sub
         sa = Split(lbStream.SelectedItem, " ")
         s = sa(1)
 
@@ -811,6 +815,7 @@ Public Class frmMain
     Private Sub OutputScriptDone()
 
         bbnOutput.Text = "Run Item"
+        SetCaption(False)
         If cParse.HaveError Then
 
             cParse.OutputError("")
@@ -949,7 +954,9 @@ Public Class frmMain
         Dim sa() As String
         Dim s As String
         Dim lx As cCode.LocationSet
+        Dim nStream As Integer
 
+        nStream = fx.ActiveStream
         If MyScriptItem > 0 Then
             If sOutput <> "" Or (sAnal <> "") Then
                 s = cPlay.ProcessTitle
@@ -984,6 +991,7 @@ Public Class frmMain
                         cAnal.StartAnalysisDLLSet(sAnal, lx.pLoc.X + lx.pSize.Width, lx.pLoc.Y, cPlay.ProcessHandle)
 
                     End If
+                    fx.ActiveStream = nStream
 
                 Else
                     cParse.SetError("Unable to start output-can not locate window title.")
@@ -1657,6 +1665,7 @@ Public Class frmMain
             bbnRunWindows.Visible = Not (lay.IstLayoutPlayList())
 
         End If
+        DoChangeItem(Mid(lbItems.SelectedItem, InStr(lbItems.SelectedItem, " ") + 1))
 
     End Sub
 
