@@ -129,6 +129,7 @@ Namespace Global.UserStrings
 
             bUpdated = False
             sa = Split(sItem, ":", 2)
+            If UBound(sa) < 1 Then Return False
             r = FindString(sa(1))
             If Not bNew And IsNothing(r) Then Return False
 

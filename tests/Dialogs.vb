@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -16,11 +15,11 @@ Public Class Dialogs
     ''' <summary>
     ''' Lays the shipped data files in the program's folder and gives a new main window.
     ''' </summary>
-    Public Shared Function NewMain() As PELDEVIO.frmMain
+    Public Shared Function NewMain(Optional bShipped As Boolean = True) As PELDEVIO.frmMain
         Dim s As String
 
         For Each s In {"Scripts.xml", "UserStrings.xml", "Layouts.xml"}
-            IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", s), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, s), True)
+            If bShipped Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", s), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, s), True)
         Next
         PELDEVIO.My.MyProject.Forms.frmMain = Nothing
         PELDEVIO.My.MyProject.Forms.frmMain.Show()
@@ -35,11 +34,18 @@ Public Class Dialogs
         tmAnswer.Start()
     End Sub
 
-    Public Shared ReadOnly Property Left As Integer
-        Get
-            Return Replies.Count
-        End Get
-    End Property
+    ''' <summary>
+    ''' Lets the program run until a dialog has shown s, for at most 20 seconds.
+    ''' </summary>
+    Public Shared Sub WaitFor(s As String)
+        Dim d As Date = Now.AddSeconds(20)
+
+        Do Until Said(s) Or Now > d
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.True(Said(s), s + " not in: " + String.Join(vbLf, Shown))
+    End Sub
 
     ''' <summary>
     ''' Answers with what Answer gave, and waits for every reply to be used.
@@ -48,6 +54,7 @@ Public Class Dialogs
         Answer(sReplies)
         a()
         Assert.Equal(0, Replies.Count)
+        Assert.False(Said("UNANSWERED"), String.Join(vbLf, Shown))
     End Sub
 
     Public Shared Function Said(s As String) As Boolean
@@ -64,9 +71,16 @@ Public Class Dialogs
         For Each fo In Application.OpenForms
             If fo.Modal Then f = fo
         Next
-        If IsNothing(f) Or Replies.Count = 0 Then Exit Sub
+        ' A list with nothing to pick closes by itself.
+        If IsNothing(f) OrElse (TypeOf f Is PELDEVIO.frmListSelect AndAlso CType(f.Controls("lbData"), ListBox).Items.Count = 0) Then Exit Sub
 
         bBusy = True
+        If Replies.Count = 0 Then
+            Shown.Add("UNANSWERED " + f.Text)
+            f.Close()
+            bBusy = False
+            Exit Sub
+        End If
         s = Replies.Dequeue()
         If TypeOf f Is PELDEVIO.frmLayout Then
             Shown.Add(f.Text)
