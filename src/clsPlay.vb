@@ -114,7 +114,7 @@ Namespace Global.Play
             n = SendIt(bWait, s)
             If n > 0 Then
                 Processes(n - 1).WaitForExit(300)
-                If Processes(n - 1).HasExited And (Not bWait Or Processes(n - 1).ExitCode <> 0) Then
+                If Processes(n - 1).HasExited AndAlso (Not bWait OrElse Processes(n - 1).ExitCode <> 0) Then
                     cParse.SetError("Unable to start " + s)
                     n = 0
                 End If
@@ -179,7 +179,7 @@ Namespace Global.Play
 
         ''' <summary>
         ''' Keeps the title, window and id of process n for the output and analysis scripts. With
-        ''' no window title, the program's name stands for it.
+        ''' no window, the program's name stands for its title.
         ''' </summary>
         Public Sub SetProcessData(n As Integer)
             Dim p As Process
@@ -195,7 +195,7 @@ Namespace Global.Play
                 ProcessHandle = p.Id
                 ProcessWindow = p.MainWindowHandle
                 ProcessTitle = p.MainWindowTitle
-                If ProcessTitle = "" Then ProcessTitle = p.ProcessName
+                If ProcessWindow = IntPtr.Zero Then ProcessTitle = p.ProcessName
             Catch
             End Try
         End Sub

@@ -21,6 +21,7 @@ Public Class Dialogs
         For Each s In {"Scripts.xml", "UserStrings.xml", "Layouts.xml"}
             If bShipped Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", s), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, s), True)
         Next
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         PELDEVIO.My.MyProject.Forms.frmMain = Nothing
         PELDEVIO.My.MyProject.Forms.frmMain.Show()
 
