@@ -88,7 +88,8 @@ Namespace Global.Play
             End Try
             Processes.Add(p)
             Places.Add("")
-            If bWait Then p.WaitForExit()
+            ' A command that cannot start ends at once; a moment is given for that to show.
+            If bWait Then p.WaitForExit() Else p.WaitForExit(200)
 
             Return Processes.Count
         End Function
@@ -113,7 +114,6 @@ Namespace Global.Play
 
             n = SendIt(bWait, s)
             If n > 0 Then
-                Processes(n - 1).WaitForExit(300)
                 If Processes(n - 1).HasExited AndAlso (Not bWait OrElse Processes(n - 1).ExitCode <> 0) Then
                     cParse.SetError("Unable to start " + s)
                     n = 0

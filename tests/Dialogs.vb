@@ -88,8 +88,8 @@ Public Class Dialogs
             f.Close()
         ElseIf TypeOf f Is PELDEVIO.frmListSelect Then
             Dim lb As ListBox = f.Controls("lbData")
-            Shown.Add(f.Text + "|" + String.Join(",", lb.Items.Cast(Of String)))
-            lb.ClearSelected()
+            Shown.Add(f.Text + "|" + String.Join(",", lb.Items.Cast(Of String)) + "|" + String.Join(",", lb.SelectedItems.Cast(Of String)))
+            If s <> "" Then lb.ClearSelected()
             For Each c2 In Split(s, ",")
                 If lb.Items.Contains(c2) Then lb.SelectedItems.Add(c2)
             Next

@@ -31,7 +31,6 @@ Public Class PlayTests
 
         ScriptTests.AddScript(f, "Grab", "Output", "echo $$ > grab.pid; echo $WINDOW$ > grab.txt; exec sleep 30", "", "", "")
         ScriptTests.AddScript(f, "Clip", "Play", "echo $$ > clip.pid; exec sleep 30", "", "1,2,3,4", "Grab", "")
-        ScriptTests.AddScript(f, "Grab", "OK")
         f.bbnRunPlay.PerformClick()
         f.lbItems.SelectedItem = "Play Clip"
         f.bbnSave.Enabled = False
