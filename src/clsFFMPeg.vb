@@ -171,7 +171,7 @@ Namespace Global.FFMPeg
                 End If
             Next
             r("Output") = My.Forms.frmMain.GetListData(True, sOutputs, r("Output").ToString, "Output Scripts of " + sName, False, vbTab)
-            r("Analysis") = InputBox("Analysis (names of User Strings, comma-joined):", sName, r("Analysis").ToString)
+            r("Analysis") = InputBox("Analysis User Strings, comma-joined:", sName, r("Analysis").ToString)
 
             If nActive < 0 Then
                 tb.Rows.Add(r)

@@ -66,6 +66,7 @@ Public Class frmListSelect
             bbnDefine.Visible = bShowb
             If lbData.Items.Count = 0 Then
                 cCode.sParam = ""
+                bbnSave.Enabled = False
                 DoExit()
             End If
         Else

@@ -77,6 +77,14 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub ListWithNothingToPickClosesWithoutAsking()
+        Dim f = Dialogs.NewMain()
+
+        PELDEVIO.My.MyProject.Forms.frmListSelect.bbnSave.Enabled = True
+        Dialogs.Run(Sub() Assert.Equal("", f.GetListData(True, "", "", "Empty")))
+    End Sub
+
+    <Fact>
     Public Sub UnknownNameGivesNoCommand()
         Dim f = Dialogs.NewMain()
 
