@@ -161,6 +161,12 @@ Namespace Global.Play
                         LastWindowPosition = r.X & "," & r.Y & "," & (r.Width - r.X) & "," & (r.Height - r.Y)
                     End If
                 End If
+                ' The shell's own children end with it.
+                If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                    Shell("taskkill /T /F /PID " & p.Id, AppWinStyle.Hide, True)
+                Else
+                    Shell("pkill -P " & p.Id, AppWinStyle.Hide, True)
+                End If
                 Try
                     p.Kill()
                 Catch

@@ -80,6 +80,28 @@ Public Class LayoutTests
     End Sub
 
     <Fact>
+    Public Sub RunItemDuringThePlaylistStopsTheItemOnNo()
+        Dim f = MainWithScripts()
+        Dim tm As New Timer With {.Interval = 800}
+
+        f.bbnPlaylists.PerformClick()
+        f.lbLayouts.SelectedItem = "Show"
+        Dialogs.Run(Sub() f.bbnEditLayout.PerformClick(), "Play Long,Play B", "", "")
+        f.bbnRunPlay.PerformClick()
+        f.rbPlayList.Checked = True
+        f.lbItems.SelectedItem = "Show"
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                f.bbnOutput.PerformClick()
+                            End Sub
+        tm.Start()
+        Dialogs.Run(Sub() f.bbnOutput.PerformClick(), "No", "OK", "OK")
+        Assert.True(Dialogs.Said("Script Stopped"))
+        Assert.False(Running("long.pid"))
+        Assert.Equal("B" + vbLf, IO.File.ReadAllText(IO.Path.Combine(sDir, "list.txt")))
+    End Sub
+
+    <Fact>
     Public Sub FavoritePlaylistRunsAndItemThatCannotStartIsReported()
         Dim f = MainWithScripts()
 

@@ -109,7 +109,8 @@ Public Class PlayTests
 
         Assert.Equal(1, cPlay.CheckDone(0))
         Assert.Equal(1, cPlay.CheckDone(7))
-        n = cPlay.SendIt(False, "sleep 30")
+        Environment.CurrentDirectory = sDir
+        n = cPlay.SendIt(False, "sleep 30 & echo $! > tree.pid; wait")
         Assert.Equal(0, cPlay.CheckDone(n))
         cPlay.SetOutputProcessIndex(n, cPlay.SendIt(False, "sleep 30"), 1)
         cPlay.StopAllProcesses()
@@ -117,6 +118,7 @@ Public Class PlayTests
         Assert.Equal(1, cPlay.CheckDone(n))
         Assert.Equal(1, cPlay.CheckDone(n + 1))
         Assert.True(cPlay.StopCmd)
+        Assert.False(Running("tree.pid"))
     End Sub
 
     <Fact>
