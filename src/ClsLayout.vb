@@ -9,7 +9,6 @@ Namespace Global.Layout
         Private fx As FFMPeg.clsFFMPeg
         Private cParse As Parser.ClsParser
         Private cPlay As Play.clsPlay
-        Private ds As DataSet
         Private tb As DataTable
         Public ActiveLayout As Integer
 
@@ -17,9 +16,7 @@ Namespace Global.Layout
             fx = fxin
             cParse = cParsein
             cPlay = cPlayin
-            ds = New DataSet
-            ds.ReadXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile))
-            tb = ds.Tables(0)
+            tb = cCode.ReadDataFile(sFile)
         End Sub
 
         Public Function GetLayouts() As String
@@ -141,12 +138,7 @@ Namespace Global.Layout
         End Sub
 
         Public Function SaveLayouts() As Boolean
-            Try
-                ds.WriteXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile), XmlWriteMode.WriteSchema)
-                Return True
-            Catch
-                Return False
-            End Try
+            Return cCode.SaveDataFile(tb, sFile)
         End Function
     End Class
 End Namespace

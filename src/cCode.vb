@@ -1,6 +1,6 @@
 ''' <summary>
 ''' State the forms share: the request and the answer of the modal dialogs, and which kinds of
-''' data have changes that Save has to write.
+''' data have changes that Save has to write; and the data files.
 ''' </summary>
 Module cCode
     Public sParam As String = ""
@@ -32,5 +32,24 @@ Module cCode
         lx.pSize = New Size(Val(sa(2)), Val(sa(3)))
 
         Return lx
+    End Function
+
+    ''' <summary>
+    ''' The table of data file sFile in the program's folder, read with its schema.
+    ''' </summary>
+    Public Function ReadDataFile(sFile As String) As DataTable
+        Dim ds As New DataSet
+
+        ds.ReadXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile))
+        Return ds.Tables(0)
+    End Function
+
+    Public Function SaveDataFile(tb As DataTable, sFile As String) As Boolean
+        Try
+            tb.DataSet.WriteXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile), XmlWriteMode.WriteSchema)
+            Return True
+        Catch
+            Return False
+        End Try
     End Function
 End Module

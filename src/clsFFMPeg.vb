@@ -11,7 +11,6 @@ Namespace Global.FFMPeg
         Private cPlay As Play.clsPlay
         Private cAnal As Analysis.clsAnalysis
         Private u As UserStrings.clsUserStrings
-        Private ds As DataSet
         Private tb As DataTable
         Private nActive As Integer = -1
 
@@ -20,9 +19,7 @@ Namespace Global.FFMPeg
             cPlay = cPlayin
             cAnal = cAnalin
             u = uin
-            ds = New DataSet
-            ds.ReadXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile))
-            tb = ds.Tables(0)
+            tb = cCode.ReadDataFile(sFile)
         End Sub
 
         Public Property ActiveStream As Integer
@@ -194,12 +191,7 @@ Namespace Global.FFMPeg
         End Function
 
         Public Function SaveStreamData() As Boolean
-            Try
-                ds.WriteXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile), XmlWriteMode.WriteSchema)
-                Return True
-            Catch
-                Return False
-            End Try
+            Return cCode.SaveDataFile(tb, sFile)
         End Function
     End Class
 End Namespace

@@ -8,15 +8,12 @@ Namespace Global.UserStrings
         Private Const sFile = "UserStrings.xml"
         Private cParse As Parser.ClsParser
         Private fx As FFMPeg.clsFFMPeg
-        Private ds As DataSet
         Private tb As DataTable
         Private bUpdated As Boolean
 
         Public Sub New(cParsein As Parser.ClsParser)
             cParse = cParsein
-            ds = New DataSet
-            ds.ReadXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile))
-            tb = ds.Tables(0)
+            tb = cCode.ReadDataFile(sFile)
         End Sub
 
         Public Sub SetFX(fxin As FFMPeg.clsFFMPeg)
@@ -170,12 +167,7 @@ Namespace Global.UserStrings
         End Sub
 
         Public Function SaveUserStringData() As Boolean
-            Try
-                ds.WriteXml(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sFile), XmlWriteMode.WriteSchema)
-                Return True
-            Catch
-                Return False
-            End Try
+            Return cCode.SaveDataFile(tb, sFile)
         End Function
     End Class
 End Namespace

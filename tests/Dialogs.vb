@@ -58,6 +58,13 @@ Public Class Dialogs
         Assert.False(Said("UNANSWERED"), String.Join(vbLf, Shown))
     End Sub
 
+    ''' <summary>
+    ''' Whether the process whose id a command wrote into sPidFile still runs.
+    ''' </summary>
+    Public Shared Function Running(sPidFile As String) As Boolean
+        Return IO.Directory.Exists("/proc/" + IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sPidFile)).Trim())
+    End Function
+
     Public Shared Function Said(s As String) As Boolean
         Return Shown.Exists(Function(x) InStr(x, s) > 0)
     End Function

@@ -19,10 +19,6 @@ Public Class LayoutTests
         Return f
     End Function
 
-    Private Shared Function Running(sPidFile As String) As Boolean
-        Return IO.Directory.Exists("/proc/" + IO.File.ReadAllText(IO.Path.Combine(sDir, sPidFile)).Trim())
-    End Function
-
     <Fact>
     Public Sub PlaylistsPanelAddEditHelpDeleteAndSave()
         Dim f = MainWithScripts()
@@ -71,7 +67,7 @@ Public Class LayoutTests
         f.bbnOutput.PerformClick()
         Assert.True(Dialogs.Said("PlayList Processing Completed."))
         Assert.Equal("A" + vbLf + "B" + vbLf, IO.File.ReadAllText(IO.Path.Combine(sDir, "list.txt")))
-        Assert.True(Running("over.pid"))
+        Assert.True(Dialogs.Running("over.pid"))
         Assert.Equal("BRAMEZA Control", f.Text)
 
         f.lbItems.SelectedItem = "None"
@@ -97,7 +93,7 @@ Public Class LayoutTests
         tm.Start()
         Dialogs.Run(Sub() f.bbnOutput.PerformClick(), "No", "OK", "OK")
         Assert.True(Dialogs.Said("Script Stopped"))
-        Assert.False(Running("long.pid"))
+        Assert.False(Dialogs.Running("long.pid"))
         Assert.Equal("B" + vbLf, IO.File.ReadAllText(IO.Path.Combine(sDir, "list.txt")))
     End Sub
 
@@ -133,6 +129,6 @@ Public Class LayoutTests
         f.bbnRunWindows.PerformClick()
         Assert.True(Dialogs.Said("Layout Control Window"))
         Assert.True(Dialogs.Said("PlayList Processing Completed."))
-        Assert.False(Running("long.pid"))
+        Assert.False(Dialogs.Running("long.pid"))
     End Sub
 End Class

@@ -5,10 +5,6 @@
 Public Class PlayTests
     Private Shared ReadOnly sDir As String = AppDomain.CurrentDomain.BaseDirectory
 
-    Private Shared Function Running(sPidFile As String) As Boolean
-        Return IO.Directory.Exists("/proc/" + IO.File.ReadAllText(IO.Path.Combine(sDir, sPidFile)).Trim())
-    End Function
-
     <Fact>
     Public Sub RunItemCountsInTheCaptionUntilTheScriptCompletes()
         Dim f = Dialogs.NewMain()
@@ -36,12 +32,12 @@ Public Class PlayTests
         f.bbnSave.Enabled = False
         f.bbnOutput.PerformClick()
         Threading.Thread.Sleep(500)
-        Assert.True(Running("clip.pid") And Running("grab.pid"))
+        Assert.True(Dialogs.Running("clip.pid") And Dialogs.Running("grab.pid"))
         Assert.Equal("sleep", IO.Path.GetFileName(IO.File.ReadAllText(IO.Path.Combine(sDir, "grab.txt")).Trim()))
 
         Dialogs.Run(Sub() f.bbnOutput.PerformClick(), "OK")
         Threading.Thread.Sleep(300)
-        Assert.False(Running("clip.pid") Or Running("grab.pid"))
+        Assert.False(Dialogs.Running("clip.pid") Or Dialogs.Running("grab.pid"))
         Assert.False(f.bbnSave.Enabled)
         Assert.Equal("BRAMEZA Control", f.Text)
     End Sub
@@ -95,10 +91,10 @@ Public Class PlayTests
         Threading.Thread.Sleep(150)
         Assert.False(IO.File.Exists(IO.Path.Combine(sDir, "meter.pid")))
         Threading.Thread.Sleep(500)
-        Assert.True(Running("meter.pid"))
+        Assert.True(Dialogs.Running("meter.pid"))
         cPlay.DoStopBatchScript(n)
         Threading.Thread.Sleep(400)
-        Assert.False(Running("meter.pid"))
+        Assert.False(Dialogs.Running("meter.pid"))
     End Sub
 
     <Fact>
@@ -118,7 +114,7 @@ Public Class PlayTests
         Assert.Equal(1, cPlay.CheckDone(n))
         Assert.Equal(1, cPlay.CheckDone(n + 1))
         Assert.True(cPlay.StopCmd)
-        Assert.False(Running("tree.pid"))
+        Assert.False(Dialogs.Running("tree.pid"))
     End Sub
 
     <Fact>
