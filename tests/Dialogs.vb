@@ -59,10 +59,12 @@ Public Class Dialogs
     End Sub
 
     ''' <summary>
-    ''' Whether the process whose id a command wrote into sPidFile still runs.
+    ''' Whether the process whose id a command wrote into sPidFile still runs (a zombie has ended).
     ''' </summary>
     Public Shared Function Running(sPidFile As String) As Boolean
-        Return IO.Directory.Exists("/proc/" + IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sPidFile)).Trim())
+        Dim sStat As String = "/proc/" + IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sPidFile)).Trim() + "/stat"
+
+        Return IO.File.Exists(sStat) AndAlso InStr(IO.File.ReadAllText(sStat), ") Z ") = 0
     End Function
 
     Public Shared Function Said(s As String) As Boolean
