@@ -4,7 +4,7 @@
 ''' <summary>
 ''' Answers the program's dialogs in turn, as a person would, and keeps what each one showed:
 ''' a message box gets the button named by the reply, an input box the reply as its text, a list
-''' the items named in the reply (comma-joined; "" cancels), a layout window "close".
+''' the items named in the reply (comma-joined; "" cancels); "close" closes any of them.
 ''' </summary>
 Public Class Dialogs
     Public Shared Shown As New List(Of String)
@@ -92,7 +92,7 @@ Public Class Dialogs
             Exit Sub
         End If
         s = Replies.Dequeue()
-        If TypeOf f Is PELDEVIO.frmLayout Then
+        If s = "close" Then
             Shown.Add(f.Text)
             f.Close()
         ElseIf TypeOf f Is PELDEVIO.frmListSelect Then

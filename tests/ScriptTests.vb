@@ -62,12 +62,12 @@ Public Class ScriptTests
         AddScript(f, "Job", "Process", "true", "", "", "", "")
         f.bbnRunPlay.PerformClick()
         Assert.Equal("All,Play,Process", Items(f.cbShowItems))
-        f.cbShowItems.SelectedItem = "Process"
-        Assert.Equal("Process Job", Items(f.lbItems))
-        Assert.False(f.bbnHelp.Enabled)
         f.cbShowItems.SelectedItem = "All"
         f.lbItems.SelectedItem = "Play Clip"
         Assert.True(f.bbnHelp.Enabled)
+        f.cbShowItems.SelectedItem = "Process"
+        Assert.Equal("Process Job", Items(f.lbItems))
+        Assert.False(f.bbnHelp.Enabled)
 
         f.BBNFFMPegItem.PerformClick()
         f.cbStreamTypes.SelectedItem = "All"
@@ -77,11 +77,12 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
-    Public Sub ListWithNothingToPickClosesWithoutAsking()
+    Public Sub ListClosedWithoutAPickAnswersNothing()
         Dim f = Dialogs.NewMain()
 
         PELDEVIO.My.MyProject.Forms.frmListSelect.bbnSave.Enabled = True
         Dialogs.Run(Sub() Assert.Equal("", f.GetListData(True, "", "", "Empty")))
+        Dialogs.Run(Sub() Assert.Equal("", f.GetListData(False, "A,B", "A", "Pick")), "close")
     End Sub
 
     <Fact>
