@@ -59,12 +59,17 @@ Public Class Dialogs
     End Sub
 
     ''' <summary>
-    ''' Whether the process whose id a command wrote into sPidFile still runs (a zombie has ended).
+    ''' Whether a process whose id a command wrote into sPidFile still runs (a zombie has ended).
     ''' </summary>
     Public Shared Function Running(sPidFile As String) As Boolean
-        Dim sStat As String = "/proc/" + IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sPidFile)).Trim() + "/stat"
+        Dim sStat As String
 
-        Return IO.File.Exists(sStat) AndAlso InStr(IO.File.ReadAllText(sStat), ") Z ") = 0
+        For Each s In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sPidFile))
+            sStat = "/proc/" + s + "/stat"
+            If IO.File.Exists(sStat) AndAlso InStr(IO.File.ReadAllText(sStat), ") Z ") = 0 Then Return True
+        Next
+
+        Return False
     End Function
 
     Public Shared Function Said(s As String) As Boolean

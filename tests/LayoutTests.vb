@@ -7,14 +7,15 @@ Public Class LayoutTests
     Private Shared Function MainWithScripts() As PELDEVIO.frmMain
         Dim f = Dialogs.NewMain()
 
-        ScriptTests.AddScript(f, "Over", "Output", "echo $$ > over.pid; exec sleep 30", "", "", "")
+        ScriptTests.AddScript(f, "Over", "Output", "echo $$ >> over.pid; exec sleep 30", "", "", "")
         ScriptTests.AddScript(f, "A", "Play", "sleep 0.4; echo A >> list.txt", "", "", "", "")
         ScriptTests.AddScript(f, "Long", "Play", "echo $$ > long.pid; exec sleep 30", "", "", "", "")
         ScriptTests.AddScript(f, "B", "Play", "sleep 0.4; echo B >> list.txt", "", "", "", "")
         f.bbnPlaylists.PerformClick()
         Dialogs.Run(Sub() f.bbnAddLayout.PerformClick(), "Show", "No", "Play A,Play B", "Output Over", "")
-        Dialogs.Run(Sub() f.bbnAddLayout.PerformClick(), "Wall", "Yes", "Play A,Play Long", "0,0,320,240", "320,0,320,240", "", "10,10,640,240")
+        Dialogs.Run(Sub() f.bbnAddLayout.PerformClick(), "Wall", "Yes", "Play A,Play Long", "0,0,320,240", "320,0,320,240", "Output Over", "10,10,640,240")
         IO.File.Delete(IO.Path.Combine(sDir, "list.txt"))
+        IO.File.Delete(IO.Path.Combine(sDir, "over.pid"))
 
         Return f
     End Function
@@ -47,6 +48,7 @@ Public Class LayoutTests
         Assert.Equal("5,5,100,100", lay.GetLayoutLocationStr(lay.ActiveLayout))
         lay.ActiveLayout = lay.GetLayoutIndexByName("Wall")
         Assert.False(lay.IstLayoutPlayList())
+        Assert.Equal("Output;Over", lay.LayOutItemscript)
         Assert.Equal("320,0,320,240", lay.GetLayoutItemSize(lay.ActiveLayout, 2))
         Assert.Equal(0, lay.GetLayoutIndexByName("Nope"))
 
@@ -129,6 +131,6 @@ Public Class LayoutTests
         f.bbnRunWindows.PerformClick()
         Assert.True(Dialogs.Said("Layout Control Window"))
         Assert.True(Dialogs.Said("PlayList Processing Completed."))
-        Assert.False(Dialogs.Running("long.pid"))
+        Assert.False(Dialogs.Running("long.pid") Or Dialogs.Running("over.pid"))
     End Sub
 End Class
