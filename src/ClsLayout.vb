@@ -8,14 +8,12 @@ Namespace Global.Layout
         Private Const sFile = "Layouts.xml"
         Private fx As FFMPeg.clsFFMPeg
         Private cParse As Parser.ClsParser
-        Private cPlay As Play.clsPlay
         Private tb As DataTable
         Public ActiveLayout As Integer
 
         Public Sub New(fxin As FFMPeg.clsFFMPeg, cParsein As Parser.ClsParser, cPlayin As Play.clsPlay)
             fx = fxin
             cParse = cParsein
-            cPlay = cPlayin
             tb = cCode.ReadDataFile(sFile)
         End Sub
 

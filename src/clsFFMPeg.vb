@@ -8,17 +8,11 @@ Namespace Global.FFMPeg
         Private Const sFile = "Scripts.xml"
         Private Const sTypes = "Play,Process,Output"
         Private cParse As Parser.ClsParser
-        Private cPlay As Play.clsPlay
-        Private cAnal As Analysis.clsAnalysis
-        Private u As UserStrings.clsUserStrings
         Private tb As DataTable
         Private nActive As Integer = -1
 
         Public Sub New(cParsein As Parser.ClsParser, cPlayin As Play.clsPlay, cAnalin As Analysis.clsAnalysis, uin As UserStrings.clsUserStrings)
             cParse = cParsein
-            cPlay = cPlayin
-            cAnal = cAnalin
-            u = uin
             tb = cCode.ReadDataFile(sFile)
         End Sub
 

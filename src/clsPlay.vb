@@ -13,7 +13,6 @@ Namespace Global.Play
         Private Shared sLogFile As String = ""
         Private Shared bShowWindow As Boolean
         Private cParse As Parser.ClsParser
-        Private cAnal As Analysis.clsAnalysis
         Private u As UserStrings.clsUserStrings
         Private fx As FFMPeg.clsFFMPeg
         Private lay As Layout.ClsLayout
@@ -30,7 +29,6 @@ Namespace Global.Play
 
         Public Sub New(cParsein As Parser.ClsParser, cAnalin As Analysis.clsAnalysis, uin As UserStrings.clsUserStrings)
             cParse = cParsein
-            cAnal = cAnalin
             u = uin
         End Sub
 
