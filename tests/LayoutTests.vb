@@ -20,6 +20,18 @@ Public Class LayoutTests
         Return f
     End Function
 
+    Private Shared Sub SelectPlaylist(f As PELDEVIO.frmMain, sName As String)
+        f.bbnRunPlay.PerformClick()
+        f.rbPlayList.Checked = True
+        f.lbItems.SelectedItem = sName
+    End Sub
+
+    Private Shared Sub SetShowItems(f As PELDEVIO.frmMain, sItems As String)
+        f.bbnPlaylists.PerformClick()
+        f.lbLayouts.SelectedItem = "Show"
+        Dialogs.Run(Sub() f.bbnEditLayout.PerformClick(), sItems, "", "")
+    End Sub
+
     <Fact>
     Public Sub PlaylistsPanelAddEditHelpDeleteAndSave()
         Dim f = MainWithScripts()
@@ -61,9 +73,7 @@ Public Class LayoutTests
     Public Sub PlaylistRunsItsItemsInTurnAfterTheItemScript()
         Dim f = MainWithScripts()
 
-        f.bbnRunPlay.PerformClick()
-        f.rbPlayList.Checked = True
-        f.lbItems.SelectedItem = "Show"
+        SelectPlaylist(f, "Show")
         Assert.False(f.bbnRunWindows.Visible)
         Dialogs.Answer("OK")
         f.bbnOutput.PerformClick()
@@ -82,12 +92,8 @@ Public Class LayoutTests
         Dim f = MainWithScripts()
         Dim tm As New Timer With {.Interval = 800}
 
-        f.bbnPlaylists.PerformClick()
-        f.lbLayouts.SelectedItem = "Show"
-        Dialogs.Run(Sub() f.bbnEditLayout.PerformClick(), "Play Long,Play B", "", "")
-        f.bbnRunPlay.PerformClick()
-        f.rbPlayList.Checked = True
-        f.lbItems.SelectedItem = "Show"
+        SetShowItems(f, "Play Long,Play B")
+        SelectPlaylist(f, "Show")
         AddHandler tm.Tick, Sub()
                                 tm.Stop()
                                 f.bbnOutput.PerformClick()
@@ -104,12 +110,8 @@ Public Class LayoutTests
         Dim f = MainWithScripts()
 
         ScriptTests.AddScript(f, "Bad", "Play", "no-such-program-here", "", "", "", "")
-        f.bbnPlaylists.PerformClick()
-        f.lbLayouts.SelectedItem = "Show"
-        Dialogs.Run(Sub() f.bbnEditLayout.PerformClick(), "Play Bad,Play B", "", "")
-        f.bbnRunPlay.PerformClick()
-        f.rbPlayList.Checked = True
-        f.lbItems.SelectedItem = "Show"
+        SetShowItems(f, "Play Bad,Play B")
+        SelectPlaylist(f, "Show")
         Dialogs.Run(Sub() f.bbnFavorite.PerformClick(), "OK")
         f.rbFavorite.Checked = True
         f.lbItems.SelectedItem = "PlayList Show"
@@ -123,9 +125,7 @@ Public Class LayoutTests
     Public Sub ShowLayoutStartsEveryItemAndClosingStopsThem()
         Dim f = MainWithScripts()
 
-        f.bbnRunPlay.PerformClick()
-        f.rbPlayList.Checked = True
-        f.lbItems.SelectedItem = "Wall"
+        SelectPlaylist(f, "Wall")
         Assert.True(f.bbnRunWindows.Visible)
         Dialogs.Answer("close", "OK")
         f.bbnRunWindows.PerformClick()
