@@ -62,7 +62,7 @@ Namespace Global.Analysis
                 Threading.Thread.Sleep(100)
             Loop
             For Each p In pList
-                If Not p.HasExited Then p.Kill()
+                If Not p.HasExited Then Play.clsPlay.EndCommand(p)
             Next
         End Sub
 

@@ -159,17 +159,23 @@ Namespace Global.Play
                         LastWindowPosition = r.X & "," & r.Y & "," & (r.Width - r.X) & "," & (r.Height - r.Y)
                     End If
                 End If
-                ' The shell's own children end with it.
-                If Environment.OSVersion.Platform = PlatformID.Win32NT Then
-                    Shell("taskkill /T /F /PID " & p.Id, AppWinStyle.Hide, True)
-                Else
-                    Shell("pkill -P " & p.Id, AppWinStyle.Hide, True)
-                End If
-                Try
-                    p.Kill()
-                Catch
-                End Try
+                EndCommand(p)
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Ends a running command that StartCommand started; the shell's own children end with it.
+        ''' </summary>
+        Public Shared Sub EndCommand(p As Process)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Shell("taskkill /T /F /PID " & p.Id, AppWinStyle.Hide, True)
+            Else
+                Shell("pkill -P " & p.Id, AppWinStyle.Hide, True)
+            End If
+            Try
+                p.Kill()
+            Catch
+            End Try
         End Sub
 
         Public Sub StopAllProcesses()

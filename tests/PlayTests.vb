@@ -78,7 +78,7 @@ Public Class PlayTests
 
         Dialogs.NewMain()
         u = New UserStrings.clsUserStrings(cParse)
-        u.UpdateSystemStringItem("Meter", "echo $$ > meter.pid; exec sleep $Len$", False, "")
+        u.UpdateSystemStringItem("Meter", "sleep $Len$ & echo $! > meter.pid; wait", False, "")
         u.UpdateSystemStringItem("Len", "30", False, "")
         cParse.SetInp(u, Nothing)
         cAnal = New Analysis.clsAnalysis("300", u, cParse)
