@@ -60,7 +60,8 @@ Namespace Global.Play
         Public Shared Function StartCommand(s As String) As Process
             Dim p As New Process
 
-            If sLogFile <> "" Then s = s + " >> """ + sLogFile + """ 2>&1"
+            ' Grouped, the whole line's output goes to the log; in braces sh starts no subshell.
+            If sLogFile <> "" Then s = IIf(Environment.OSVersion.Platform = PlatformID.Win32NT, "(" + s + ")", "{ " + s + vbLf + "}") + " >> """ + sLogFile + """ 2>&1"
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 p.StartInfo.FileName = "cmd.exe"
                 p.StartInfo.Arguments = "/c " + s

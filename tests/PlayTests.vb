@@ -125,9 +125,9 @@ Public Class PlayTests
         IO.File.Delete(sLog)
         cPlay.LogFileOption = 1
         cPlay.SetupSource()
-        cPlay.SendIt(True, "echo ""it's logged""")
+        cPlay.SendIt(True, "echo ""it's""; echo logged")
         cPlay.LogFileOption = 0
         cPlay.SetupSource()
-        Assert.Equal("it's logged", IO.File.ReadAllText(sLog).Trim())
+        Assert.Equal("it's" + vbLf + "logged", IO.File.ReadAllText(sLog).Trim())
     End Sub
 End Class
