@@ -49,6 +49,7 @@ Public Class frmMain
     Private fLayout As frmLayout
     Private SessionScript() As Integer
     Private MyScriptItem As Integer
+    Private MyScriptStream As Integer
     Private t As clsTime
     Private WithEvents MyT As Timer
     Private bDone As Boolean
@@ -828,13 +829,14 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' fx.StreamLocation refers to whichever stream fx.ActiveStream was last set to.
+    ''' fx.StreamLocation refers to the stream of the script that was started.
     ''' </summary>
     Private Sub DoStopScript(nScriptItem As Integer)
         Dim s As String
 
 
         cPlay.DoStopBatchScript(nScriptItem)
+        fx.ActiveStream = MyScriptStream
         s = fx.StreamLocation
 
         ' A window moved during the run has its position stored back, which marks the scripts as
@@ -896,6 +898,7 @@ Public Class frmMain
 
                 Dim bConsole As Boolean = False
 
+                MyScriptStream = fx.ActiveStream
                 MyScriptItem = cPlay.DoPlayScript(bConsole, fx.ActiveStream)
 
 

@@ -27,12 +27,15 @@ Public Class PlayTests
 
         ScriptTests.AddScript(f, "Grab", "Output", "echo $$ > grab.pid; echo $WINDOW$ > grab.txt; exec sleep 30", "", "", "")
         ScriptTests.AddScript(f, "Clip", "Play", "echo $$ > clip.pid; exec sleep 30", "", "1,2,3,4", "Grab", "")
+        ScriptTests.AddScript(f, "Other", "Play", "true", "", "", "", "")
         f.bbnRunPlay.PerformClick()
         f.lbItems.SelectedItem = "Play Clip"
         f.bbnSave.Enabled = False
         f.bbnOutput.PerformClick()
         Threading.Thread.Sleep(500)
         Assert.True(Dialogs.Running("clip.pid") And Dialogs.Running("grab.pid"))
+        ' The place is stored back into the script that was started, not the selected one.
+        f.lbItems.SelectedItem = "Play Other"
         Assert.Equal("sleep", IO.Path.GetFileName(IO.File.ReadAllText(IO.Path.Combine(sDir, "grab.txt")).Trim()))
 
         Dialogs.Run(Sub() f.bbnOutput.PerformClick(), "OK")
