@@ -1081,6 +1081,10 @@ Public Class frmMain
 
         Next
 
+        If lbItems.Items.Count > 0 Then
+            lbItems.SelectedIndex = 0
+        End If
+
     End Sub
 
     ''' <summary>

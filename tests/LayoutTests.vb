@@ -114,7 +114,6 @@ Public Class LayoutTests
         SelectPlaylist(f, "Show")
         Dialogs.Run(Sub() f.bbnFavorite.PerformClick(), "OK")
         f.rbFavorite.Checked = True
-        f.lbItems.SelectedItem = "PlayList Show"
         Dialogs.Run(Sub() f.bbnOutput.PerformClick(), "OK", "OK")
         Assert.True(Dialogs.Said("Unable to start"))
         Assert.True(Dialogs.Said("PlayList Processing Completed."))

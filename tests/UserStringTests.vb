@@ -72,7 +72,6 @@ Public Class UserStringTests
         Dialogs.Run(Sub() f.bbnFavorite.PerformClick(), "OK")
         f.rbFavorite.Checked = True
         Assert.Equal("Script Play Clip,Script Play Job", ScriptTests.Items(f.lbItems))
-        f.lbItems.SelectedItem = "Script Play Clip"
         Dialogs.Run(Sub() f.bbnFavorite.PerformClick(), "Yes", "OK")
         Dialogs.Run(Sub() f.bbnSave.PerformClick(), "No")
 
