@@ -1384,7 +1384,6 @@ Public Class frmMain
         If u.StringUpdated Then
 
             ShowUserStrings()
-            lbUserStrings.SelectedIndex = 0
             SetDataUpdated(2)
 
         End If

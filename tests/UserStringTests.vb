@@ -42,6 +42,9 @@ Public Class UserStringTests
 
         Dialogs.Run(Sub() f.bbnDeleteUserString.PerformClick(), "Yes", "OK")
         Assert.Equal("Video:Clip", ScriptTests.Items(f.lbUserStrings))
+        f.cbUserStringTypes.SelectedItem = "Audio"
+        Dialogs.Run(Sub() f.bbnAddUserString.PerformClick(), "Size", "Video", "10", "")
+        Assert.Equal("", ScriptTests.Items(f.lbUserStrings))
         Assert.Equal("a.mp4", New UserStrings.clsUserStrings(Nothing).GetSystemCommandByName("Clip"))
     End Sub
 
