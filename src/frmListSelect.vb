@@ -41,8 +41,7 @@ Public Class frmListSelect
             bbnEdit.Visible = sArray(6) <> ""
             sArray = Split(sArray(5), nChar)
             lbData.Items.Clear()
-            ' sDefine is indexed by position in the split, but empty parts add no list item.
-            ' DoDefine reads it by list index, so the two line up only while no part is empty.
+            ' sDefine is indexed by list position, as DoDefine reads it; empty parts add no item.
             ReDim sDefine(UBound(sArray))
             bShowb = False
             For nArray = 0 To UBound(sArray)
@@ -50,11 +49,11 @@ Public Class frmListSelect
                 If nLoc <> "" Then
                     Dim nArray2 As String = InStr(nLoc, Chr(58))
                     If (nArray2 > 0) And (bData = False) Then
-                        sDefine(nArray) = Mid(nLoc, nArray2 + 1, Len(nLoc) - nArray2)
+                        sDefine(lbData.Items.Count) = Mid(nLoc, nArray2 + 1, Len(nLoc) - nArray2)
                         nLoc = Mid(nLoc, 1, nArray2 - 1)
                         bShowb = True
                     Else
-                        sDefine(nArray) = ""
+                        sDefine(lbData.Items.Count) = ""
                     End If
                     lbData.Items.Add(nLoc)
                     ' Substring match, so text "AB" preselects both "A" and "B".
@@ -132,7 +131,7 @@ Public Class frmListSelect
     End Sub
 
     Private Sub bbnDefine_Click(sender As Object, e As EventArgs) Handles bbnDefine.Click
-        DoDefine()
+        If lbData.SelectedIndex >= 0 Then DoDefine()
     End Sub
 
     Private Sub lbData_DoubleClick(sender As Object, e As EventArgs) Handles lbData.DoubleClick

@@ -4,7 +4,8 @@
 ''' <summary>
 ''' Answers the program's dialogs in turn, as a person would, and keeps what each one showed:
 ''' a message box gets the button named by the reply, an input box the reply as its text, a list
-''' the items named in the reply (comma-joined; "" cancels); "close" closes any of them.
+''' the items named in the reply (comma-joined; "" cancels, "?" asks Help with none picked); "close"
+''' closes any of them.
 ''' </summary>
 Public Class Dialogs
     Public Shared Shown As New List(Of String)
@@ -107,7 +108,7 @@ Public Class Dialogs
             For Each c2 In Split(s, ",")
                 If lb.Items.Contains(c2) Then lb.SelectedItems.Add(c2)
             Next
-            Button(f, IIf(s = "", "Cancel", IIf(s = "$", "Add Item", "Select"))).PerformClick()
+            Button(f, IIf(s = "", "Cancel", IIf(s = "$", "Add Item", IIf(s = "?", "Help", "Select")))).PerformClick()
         Else
             Dim fi As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If IsNothing(fi) Then

@@ -83,6 +83,7 @@ Public Class ScriptTests
         PELDEVIO.My.MyProject.Forms.frmListSelect.bbnSave.Enabled = True
         Dialogs.Run(Sub() Assert.Equal("", f.GetListData(True, "", "", "Empty")))
         Dialogs.Run(Sub() Assert.Equal("", f.GetListData(False, "A,B", "A", "Pick")), "close")
+        Dialogs.Run(Sub() Assert.Equal("B", f.GetListData(False, "A:alpha,B:beta", "", "Pick")), "?", "B")
     End Sub
 
     <Fact>
