@@ -1095,6 +1095,7 @@ Public Class frmMain
         Dim n As Integer
         Dim b As Boolean
         Dim s As String
+        Dim bFailed As Boolean
 
 
         b = True
@@ -1131,9 +1132,12 @@ Public Class frmMain
                 End Select
 
                 If b Then
-                    bbnSave.Enabled = False
+                    bbnSave.Enabled = bFailed
 
                 Else
+                    ' Save stays on while any file failed, so the changes are not taken as saved.
+                    bFailed = True
+                    bbnSave.Enabled = True
                     cParse.MyMsgBox("Error in saving " + s, "User Message", MessageBoxButtons.OKCancel)
                 End If
 

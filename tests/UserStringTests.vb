@@ -85,10 +85,21 @@ Public Class UserStringTests
     <Fact>
     Public Sub DoneAsksWithUnsavedChangesAndSaveThenExitCloses()
         Dim f = Dialogs.NewMain()
+        Dim sScripts As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Scripts.xml")
 
         f.rbPlayList.Checked = True
         Dialogs.Run(Sub() f.bbnExit.PerformClick(), "No")
         Assert.True(f.Visible)
+        ' A file that cannot be written keeps Save on, even when a later file saves.
+        ScriptTests.AddScript(f, "Clip", "Play", "sleep 1", "", "", "")
+        IO.File.Delete(sScripts)
+        IO.Directory.CreateDirectory(sScripts)
+        Try
+            Dialogs.Run(Sub() f.bbnSave.PerformClick(), "OK")
+            Assert.True(f.bbnSave.Enabled)
+        Finally
+            IO.Directory.Delete(sScripts)
+        End Try
         Dialogs.Run(Sub() f.bbnSave.PerformClick(), "Yes")
         Assert.False(f.Visible)
     End Sub
