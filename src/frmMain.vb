@@ -1530,6 +1530,7 @@ Public Class frmMain
         If nCurrentType = RUNFAVORITE Then
 
             sFilter = ""
+            If lbItems.SelectedIndex < 0 Then Exit Sub
             s = Split(lbItems.SelectedItem, vbTab)
 
 

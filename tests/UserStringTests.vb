@@ -80,6 +80,8 @@ Public Class UserStringTests
 
         f = Dialogs.NewMain(False)
         Assert.Equal("Script Play Job", ScriptTests.Items(f.lbItems))
+        Dialogs.Run(Sub() f.bbnFavorite.PerformClick(), "Yes", "OK")
+        Dialogs.Run(Sub() f.bbnOutput.PerformClick())
     End Sub
 
     <Fact>
