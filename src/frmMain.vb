@@ -534,7 +534,8 @@ Public Class frmMain
         Dim s As WINDOWPLACEMENT
         ' GetWindowPlacement requires Length to hold the structure size before the call.
         s.Length = System.Runtime.InteropServices.Marshal.SizeOf(s)
-        Return GetWindowPlacement(hwnd, s)
+        GetWindowPlacement(hwnd, s)
+        Return s.showCmd
 
     End Function
 
