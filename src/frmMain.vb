@@ -170,11 +170,11 @@ Public Class frmMain
         ' Checking a radio button fires its CheckedChanged handler, which calls SetRunType. A
         ' PlayType outside 1 to 3 checks nothing and leaves lbItems empty.
         Select Case nPlayType
-            Case 1
+            Case RUNSCRIPT
                 rbFFMPeg.Checked = True
-            Case 2
+            Case RUNPLAYLIST
                 rbPlayList.Checked = True
-            Case 3
+            Case RUNFAVORITE
                 rbFavorite.Checked = True
         End Select
 
@@ -737,7 +737,7 @@ Public Class frmMain
     Private Sub DoScriptsUpdated()
 
         ShowScript(lbStream, cbStreamTypes.SelectedIndex)
-        If nCurrentType = 1 Then
+        If nCurrentType = RUNSCRIPT Then
             ShowScript(lbItems, 0)
         End If
 
@@ -1157,7 +1157,7 @@ Public Class frmMain
         If nType <> nCurrentType Then
             lbItems.Items.Clear()
             nCurrentType = nType
-            If nCurrentType <> 3 Then
+            If nCurrentType <> RUNFAVORITE Then
                 bbnFavorite.Text = "Make Favorite"
 
             Else
@@ -1171,15 +1171,15 @@ Public Class frmMain
 
             Select Case nCurrentType
 
-                Case 1
+                Case RUNSCRIPT
 
                     gbSubSet.Visible = True
                     ShowScript(lbItems, cbShowItems.SelectedIndex)
 
-                Case 3
+                Case RUNFAVORITE
                     DisplayFavorites()
 
-                Case 2
+                Case RUNPLAYLIST
 
 
                     ShowLayouts(lbItems)
@@ -1283,7 +1283,7 @@ Public Class frmMain
         Dim st As String
 
 
-        If nCurrentType <> 3 Then
+        If nCurrentType <> RUNFAVORITE Then
             n = InStr(sItem, vbTab)
             If n > 0 Then
                 s = Mid(sItem, 1, n - 1)
@@ -1291,7 +1291,7 @@ Public Class frmMain
                 s = sItem
             End If
 
-            If nCurrentType <> 2 Then
+            If nCurrentType <> RUNPLAYLIST Then
                 st = "Script"
             Else
                 st = "PlayList"
@@ -1330,13 +1330,13 @@ Public Class frmMain
         Dim b As Boolean
         Select Case nCurrentType
 
-            Case 1
+            Case RUNSCRIPT
                 fx.ActiveStream = fx.GetStreamIndexbyName(sItem)
                 b = (fx.StreamDesc <> "")
 
                 bbnHelp.Enabled = b
 
-            Case 2
+            Case RUNPLAYLIST
                 ShowLayouts(lbLayouts)
 
         End Select
@@ -1348,14 +1348,14 @@ Public Class frmMain
 
         Select Case nType
 
-            Case 1
+            Case RUNSCRIPT
                 DoShowScript(sItem)
 
-            Case 2
+            Case RUNPLAYLIST
 
                 DoShowLayout(False, sItem)
 
-            Case 3
+            Case RUNFAVORITE
 
 
         End Select
@@ -1503,7 +1503,7 @@ Public Class frmMain
 
     Private Sub rbFavorite_CheckedChanged(sender As Object, e As EventArgs) Handles rbFavorite.CheckedChanged
 
-        SetRunType(3)
+        SetRunType(RUNFAVORITE)
 
     End Sub
 
