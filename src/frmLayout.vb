@@ -74,9 +74,7 @@ Public Class frmLayout
         Dim sOutput As String
         Dim nTab As Integer
         Dim nEPlay As Integer
-        Dim pLay As Process
         Dim sItemName As String
-        pLay = Nothing
         sOutput = ""
         sItemName = sItem
         nTab = InStr(sItemName, vbTab)

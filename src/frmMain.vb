@@ -411,7 +411,6 @@ Public Class frmMain
 
     Private Sub DoEditLayout(bNew As Boolean)
         Dim s As String
-        Dim n As Integer
 
 
         If bNew Then
@@ -437,7 +436,6 @@ Public Class frmMain
     Private Sub DoEditLayoutLayout()
 
         Dim s As String
-        Dim n As Integer
 
         ' Index 0 is never edited here. A missing location defaults to the right edge of this
         ' form, for example Left 10, Width 186, Top 10 gives "196,10,400,300".
@@ -470,9 +468,6 @@ Public Class frmMain
     ''' </summary>
     Private Function DoStartListItem(bWait As Boolean, sItem As String, sLoc As String) As Integer
 
-        Dim p As System.Diagnostics.Process = Nothing
-
-        Dim sp() As String
         Dim s As String
         Dim spos As Integer
         Dim n As Integer
@@ -588,7 +583,6 @@ Public Class frmMain
 
         Dim n As Integer
         Dim i As Integer
-        Dim s As String
         Dim sa() As String
         Dim slox As String
 
@@ -1366,7 +1360,6 @@ Public Class frmMain
     ''' The first layout cannot be deleted.
     ''' </summary>
     Private Sub DoDeleteLayout()
-        Dim n As Integer
 
         If lbLayouts.SelectedIndex > 0 Then
             If cParse.MyMsgBox("Do You Wish to delete Layout-" + lbLayouts.SelectedItem, "User Message", MessageBoxButtons.YesNo) = DialogResult.Yes Then
