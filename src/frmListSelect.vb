@@ -18,8 +18,8 @@ Public Class frmListSelect
 
         Dim sArray() As String
         Dim nArray As Integer
-        Dim bShowb As Boolean
-        Dim nLoc As String
+        Dim bShowDefine As Boolean
+        Dim sItem As String
 
         ' Needs 7 ";" fields: multi-select flag "1", disable definitions, item separator,
         ' preselected text, caption, items, show Add/Edit. E.g. "1;;|;B;Pick;A:alpha|B:beta;"
@@ -33,36 +33,36 @@ Public Class frmListSelect
             Else
                 lbData.SelectionMode = SelectionMode.One
             End If
-            Dim bData As Boolean = sArray(1) <> ""
-            Dim nChar As String = sArray(2)
+            Dim bNoDefine As Boolean = sArray(1) <> ""
+            Dim sSeparator As String = sArray(2)
             Dim sSelected As String = sArray(3)
             Me.Text = sArray(4)
             bbnAdd.Visible = sArray(6) <> ""
             bbnEdit.Visible = sArray(6) <> ""
-            sArray = Split(sArray(5), nChar)
+            sArray = Split(sArray(5), sSeparator)
             lbData.Items.Clear()
             ' sDefine is indexed by list position, as DoDefine reads it; empty parts add no item.
             ReDim sDefine(UBound(sArray))
-            bShowb = False
+            bShowDefine = False
             For nArray = 0 To UBound(sArray)
-                nLoc = sArray(nArray)
-                If nLoc <> "" Then
-                    Dim nArray2 As String = InStr(nLoc, Chr(58))
-                    If (nArray2 > 0) And (bData = False) Then
-                        sDefine(lbData.Items.Count) = Mid(nLoc, nArray2 + 1, Len(nLoc) - nArray2)
-                        nLoc = Mid(nLoc, 1, nArray2 - 1)
-                        bShowb = True
+                sItem = sArray(nArray)
+                If sItem <> "" Then
+                    Dim nColon As Integer = InStr(sItem, Chr(58))
+                    If (nColon > 0) And (bNoDefine = False) Then
+                        sDefine(lbData.Items.Count) = Mid(sItem, nColon + 1, Len(sItem) - nColon)
+                        sItem = Mid(sItem, 1, nColon - 1)
+                        bShowDefine = True
                     Else
                         sDefine(lbData.Items.Count) = ""
                     End If
-                    lbData.Items.Add(nLoc)
+                    lbData.Items.Add(sItem)
                     ' Substring match, so text "AB" preselects both "A" and "B".
-                    If InStr(sSelected, nLoc) > 0 Then
-                        lbData.SelectedItems.Add(nLoc)
+                    If InStr(sSelected, sItem) > 0 Then
+                        lbData.SelectedItems.Add(sItem)
                     End If
                 End If
             Next
-            bbnDefine.Visible = bShowb
+            bbnDefine.Visible = bShowDefine
             If lbData.Items.Count = 0 Then
                 cCode.sParam = ""
                 bbnSave.Enabled = False
