@@ -10,7 +10,7 @@ Public Class frmLayout
     Private fx As FFMPeg.clsFFMPeg
     Private cParse As Parser.ClsParser
     Private nWin As Integer
-    Private nPlay As Integer
+    Private nLayout As Integer
     Private LayOutProcess() As Integer
     Private nLayoutScript As Integer
     Private bStop As Boolean
@@ -25,9 +25,8 @@ Public Class frmLayout
         cParse = cParsein
         lay = layin
         nWin = 0
-        ' nPlay is a layout index; GetLayoutItemSize takes the item number 1-based, so item 0 is
-        ' asked for as 1.
-        nPlay = lay.GetLayoutIndexByName(sLayout)
+        ' GetLayoutItemSize takes the item number 1-based, so item 0 is asked for as 1.
+        nLayout = lay.GetLayoutIndexByName(sLayout)
     End Sub
 
     Private Sub DoInit()
@@ -43,20 +42,20 @@ Public Class frmLayout
         For nItem = 0 To UBound(Item)
             ' FormClosing sets bStop, so once closing starts no further items are launched.
             If bStop Then Exit For
-            sLoc = lay.GetLayoutItemSize(nPlay, nItem + 1)
+            sLoc = lay.GetLayoutItemSize(nLayout, nItem + 1)
             LayOutProcess(nItem) = DoShowLayout(Item(nItem), sLoc)
         Next nItem
     End Sub
     Private Sub ProcessOutputCommand(ByVal sOutput As String)
-        Dim nOutputstream As Integer
+        Dim nSemicolon As Integer
         Dim scmd As String
         nLayoutScript = 0
         If sOutput <> "" Then
             ' Text after the first ";" names the stream, e.g. "x;Main" uses stream "Main". Without
             ' ";" no output process starts.
-            nOutputstream = InStr(sOutput, Chr(59))
-            If nOutputstream > 0 Then
-                fx.ActiveStream = fx.GetStreamIndexbyName(Mid(sOutput, nOutputstream + 1, Len(sOutput) - nOutputstream))
+            nSemicolon = InStr(sOutput, Chr(59))
+            If nSemicolon > 0 Then
+                fx.ActiveStream = fx.GetStreamIndexbyName(Mid(sOutput, nSemicolon + 1, Len(sOutput) - nSemicolon))
                 scmd = fx.StreamCommand
                 ' The caption stands in for $WINDOW$, so the stream command can refer to this
                 ' window by its title.
@@ -73,7 +72,7 @@ Public Class frmLayout
         Dim i As Integer
         Dim sOutput As String
         Dim nTab As Integer
-        Dim nEPlay As Integer
+        Dim nProcess As Integer
         Dim sItemName As String
         sOutput = ""
         sItemName = sItem
@@ -95,19 +94,19 @@ Public Class frmLayout
         End If
         sOutput = cParse.ReplaceProsigns(sOutput)
         If sOutput <> "" Then
-            nEPlay = cPlay.SendIt(False, sOutput)
-            If nEPlay = 0 Then cParse.SetError("Unable to Start Process-" & sItemName)
+            nProcess = cPlay.SendIt(False, sOutput)
+            If nProcess = 0 Then cParse.SetError("Unable to Start Process-" & sItemName)
             If cParse.HaveError Then
                 cParse.OutputError("")
             Else
-                cPlay.SetProcessData(nEPlay)
-                Dim hPlay = cPlay.SetProcessLoc(nEPlay, sLoc)
+                cPlay.SetProcessData(nProcess)
+                Dim hPlay = cPlay.SetProcessLoc(nProcess, sLoc)
                 ' Re-parents only a real window handle, and not while the form is closing.
                 If bStop = False And hPlay > 0 Then
                     SetParent(CType(hPlay, IntPtr), Me.Handle)
                 End If
             End If
-            DoShowLayout = nEPlay
+            DoShowLayout = nProcess
         End If
 
     End Function
