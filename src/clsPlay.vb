@@ -25,7 +25,7 @@ Namespace Global.Play
         Public LastWindowPosition As String = ""
         Public ProcessTitle As String = ""
         Public ProcessWindow As IntPtr
-        Public ProcessHandle As Integer
+        Public ProcessId As Integer
 
         Public Sub New(cParsein As Parser.ClsParser, cAnalin As Analysis.clsAnalysis, uin As UserStrings.clsUserStrings)
             cParse = cParsein
@@ -197,13 +197,13 @@ Namespace Global.Play
 
             ProcessTitle = ""
             ProcessWindow = IntPtr.Zero
-            ProcessHandle = 0
+            ProcessId = 0
             If n < 1 Or n > Processes.Count Then Exit Sub
 
             p = Processes(n - 1)
             Try
                 p.Refresh()
-                ProcessHandle = p.Id
+                ProcessId = p.Id
                 ProcessWindow = p.MainWindowHandle
                 ProcessTitle = p.MainWindowTitle
                 If ProcessWindow = IntPtr.Zero Then ProcessTitle = p.ProcessName

@@ -986,7 +986,7 @@ Public Class frmMain
 
                         ' The analysis window goes to the right of the script window. A location
                         ' at (100,50) with width 640 places it at (740,50).
-                        cAnal.StartAnalysisDLLSet(sAnal, lx.pLoc.X + lx.pSize.Width, lx.pLoc.Y, cPlay.ProcessHandle)
+                        cAnal.StartAnalysisDLLSet(sAnal, lx.pLoc.X + lx.pSize.Width, lx.pLoc.Y, cPlay.ProcessId)
 
                     End If
                     fx.ActiveStream = nStream

@@ -90,7 +90,7 @@ Public Class PlayTests
 
         n = cPlay.SendIt(False, "sleep 30")
         cPlay.SetProcessData(n)
-        cAnal.StartAnalysisDLLSet("Meter", 0, 0, cPlay.ProcessHandle)
+        cAnal.StartAnalysisDLLSet("Meter", 0, 0, cPlay.ProcessId)
         Threading.Thread.Sleep(150)
         Assert.False(IO.File.Exists(IO.Path.Combine(sDir, "meter.pid")))
         Threading.Thread.Sleep(500)
