@@ -23,7 +23,7 @@ Module cCode
     ''' <summary>
     ''' "x,y,w,h" gives the place and the size; a missing part is 0.
     ''' </summary>
-    Public Function Convertlocationtostr(s As String) As LocationSet
+    Public Function ConvertStrToLocation(s As String) As LocationSet
         Dim lx As LocationSet
         Dim sa() As String
 

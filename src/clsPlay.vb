@@ -225,7 +225,7 @@ Namespace Global.Play
             If p.HasExited Then Return 0
             If p.MainWindowHandle = IntPtr.Zero Then Return 0
 
-            lx = cCode.Convertlocationtostr(sLoc)
+            lx = cCode.ConvertStrToLocation(sLoc)
             If sLoc <> "" Then MoveWindow(p.MainWindowHandle, lx.pLoc.X, lx.pLoc.Y, lx.pSize.Width, lx.pSize.Height, True)
 
             Return p.MainWindowHandle

@@ -982,7 +982,7 @@ Public Class frmMain
 
                         cAnal.SetAnalysisWindow(cPlay.ProcessWindow)
 
-                        lx = cCode.Convertlocationtostr(sloc)
+                        lx = cCode.ConvertStrToLocation(sloc)
 
                         ' The analysis window goes to the right of the script window. A location
                         ' at (100,50) with width 640 places it at (740,50).

@@ -48,10 +48,10 @@ Public Class ParserTests
 
     <Fact>
     Public Sub LocationSetReadsPlaceAndSize()
-        Dim lx As PELDEVIO.cCode.LocationSet = PELDEVIO.cCode.Convertlocationtostr("100,50,640,480")
+        Dim lx As PELDEVIO.cCode.LocationSet = PELDEVIO.cCode.ConvertStrToLocation("100,50,640,480")
 
         Assert.Equal(New Drawing.Point(100, 50), lx.pLoc)
         Assert.Equal(New Drawing.Size(640, 480), lx.pSize)
-        Assert.Equal(New Drawing.Size(0, 0), PELDEVIO.cCode.Convertlocationtostr("5,6").pSize)
+        Assert.Equal(New Drawing.Size(0, 0), PELDEVIO.cCode.ConvertStrToLocation("5,6").pSize)
     End Sub
 End Class
