@@ -73,7 +73,7 @@ Namespace Global.Layout
             Return sa(nItem - 1)
         End Function
 
-        Public Function IstLayoutPlayList() As Boolean
+        Public Function IsLayoutPlayList() As Boolean
             Return GetField(ActiveLayout, "PlayList") <> "False"
         End Function
 

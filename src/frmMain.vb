@@ -1667,7 +1667,7 @@ Public Class frmMain
 
         If (rbPlayList.Checked Or (rbFavorite.Checked And (Mid(lbItems.SelectedItem, 1, 6) = "Layout"))) Then
             lay.ActiveLayout = lay.GetLayoutIndexByName(lbItems.SelectedItem)
-            bbnRunWindows.Visible = Not (lay.IstLayoutPlayList())
+            bbnRunWindows.Visible = Not (lay.IsLayoutPlayList())
 
         End If
         DoChangeItem(Mid(lbItems.SelectedItem, InStr(lbItems.SelectedItem, " ") + 1))
