@@ -51,7 +51,7 @@ Public Class frmMain
     Private MyScriptItem As Integer
     Private MyScriptStream As Integer
     Private t As clsTime
-    Private WithEvents MyT As Timer
+    Private WithEvents captionTimer As Timer
     Private bDone As Boolean
     Private ActiveScriptWindow As Integer
     Public Delegate Function Win32Callback _
@@ -146,8 +146,8 @@ Public Class frmMain
         bProcessCtl = False
 
         t = New clsTime
-        MyT = New Timer
-        MyT.Interval = 100
+        captionTimer = New Timer
+        captionTimer.Interval = 100
 
         cbUserStringTypes.Items.Clear()
         s = Split(u.GetUserStringTypes, ",")
@@ -233,12 +233,12 @@ Public Class frmMain
 
         If b Then
             t.StartTime()
-            MyT.Start()
+            captionTimer.Start()
             Me.Text = " Processing 00:00"
 
        Else
             t.StopTime()
-            MyT.Stop()
+            captionTimer.Stop()
             Me.Text = "BRAMEZA Control"
         End If
 
@@ -721,7 +721,7 @@ Public Class frmMain
 
         End If
 
-        MyT.Stop()
+        captionTimer.Stop()
         cParse.MyMsgBox("PlayList Processing Completed.", "User Message", MessageBoxButtons.OKCancel)
 
         SetCaption(False)
@@ -1560,7 +1560,7 @@ Public Class frmMain
     ''' Save being enabled means there are unsaved changes, and answering No keeps the form open.
     ''' Running processes are stopped before the form closes.
     ''' </summary>
-    Private Sub frmTest_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         If bbnSave.Enabled Then
             If (cParse.MyMsgBox("Do you wish to Exit and lose changes?", "User Message", MessageBoxButtons.YesNo) = DialogResult.No) Then
@@ -1684,7 +1684,7 @@ Public Class frmMain
     End Sub
 
 
-    Private Sub iTemTimer_Tick(sender As Object, e As EventArgs) Handles itemTimer.Tick
+    Private Sub itemTimer_Tick(sender As Object, e As EventArgs) Handles itemTimer.Tick
         Dim n As Integer
 
         n = cPlay.CheckDone(MyScriptItem)
@@ -1713,7 +1713,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MyT_Tick(sender As Object, e As EventArgs) Handles MyT.Tick
+    Private Sub captionTimer_Tick(sender As Object, e As EventArgs) Handles captionTimer.Tick
         Me.Text = " Processing " + t.GetTime()
 
     End Sub
