@@ -99,10 +99,10 @@ Public Class frmListSelect
     End Sub
 
     Private Sub DoDefine()
-        Dim msg_resp As String = sDefine(lbData.SelectedIndex)
-        If msg_resp = "" Then msg_resp = "No Definition Available for " + lbData.SelectedItem
+        Dim sMessage As String = sDefine(lbData.SelectedIndex)
+        If sMessage = "" Then sMessage = "No Definition Available for " + lbData.SelectedItem
 
-        MsgBox(msg_resp, MsgBoxStyle.OkOnly, "Definition of " + lbData.SelectedItem)
+        MsgBox(sMessage, MsgBoxStyle.OkOnly, "Definition of " + lbData.SelectedItem)
     End Sub
     Private Sub bbnSave_Click(sender As Object, e As EventArgs) Handles bbnSave.Click
         DoSelect()
